@@ -1,0 +1,25 @@
+' Stand-in for the host program's types that UserCode is handed; it does not rebuild the host.
+Namespace Foxtable
+
+    Public Class BeforeConnectOuterDataSourceEventArgs
+        Public Name, ProjectPath, ConnectionString As String
+    End Class
+
+    Public Class BeforeLoadOuterTableEventArgs
+        Public DataTableName, SelectString As String
+    End Class
+
+    Public Class FTPUploadEventArgs
+        Public LocalFile As String
+        Public CancelAll As Boolean
+    End Class
+
+    Public Class FileInfo
+        Public ReadOnly Length As Long
+
+        Public Sub New(ByVal fileName As String)
+            Length = New System.IO.FileInfo(fileName).Length
+        End Sub
+    End Class
+
+End Namespace
