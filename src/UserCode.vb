@@ -68,8 +68,8 @@ Public Module UserCode
 
     Public Sub BeforeUpload(ByVal e As Foxtable.FTPUploadEventArgs)
         Dim myFile As New Foxtable.FileInfo(e.LocalFile)
-        ' Sizes are in bytes, so a file of exactly 521000 bytes still uploads.
-        If myFile.Length > 521000L Then
+        ' Sizes are in bytes, so a file of exactly 512000 bytes still uploads.
+        If myFile.Length > 512000L Then
             '如果大于限制大小，则取消所有上传
             e.CancelAll = True
             MessageBox.Show("只能上传小于512kb的文件!")

@@ -26,9 +26,9 @@ Public Class UserCodeTests
     End Sub
 
     <Fact>
-    Sub CancelsAllUploadsOver521000BytesWithMessage()
+    Sub CancelsAllUploadsOver512000BytesWithMessage()
         Dim file = IO.Path.GetTempFileName(), shown = 0
-        IO.File.WriteAllBytes(file, New Byte(520999) {})
+        IO.File.WriteAllBytes(file, New Byte(511999) {})
         Dim e As New FTPUploadEventArgs With {.LocalFile = file}
         Dim timer As New Timer With {.Interval = 300, .Enabled = True}
         AddHandler timer.Tick, Sub()
@@ -39,7 +39,7 @@ Public Class UserCodeTests
                                End Sub
         UserCode.BeforeUpload(e)
         Assert.False(e.CancelAll)
-        IO.File.WriteAllBytes(file, New Byte(521000) {})
+        IO.File.WriteAllBytes(file, New Byte(512000) {})
         UserCode.BeforeUpload(e)
         timer.Dispose()
         IO.File.Delete(file)
