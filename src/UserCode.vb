@@ -67,7 +67,7 @@ Public Module UserCode
     End Sub
 
     Public Sub BeforeUpload(ByVal e As Foxtable.FTPUploadEventArgs)
-        Dim myFile As New Foxtable.FileInfo(e.LocalFile)
+        Dim myFile As New IO.FileInfo(e.LocalFile)
         ' Sizes are in bytes, so a file of exactly 512000 bytes still uploads.
         If myFile.Length > 512000L Then
             '如果大于限制大小，则取消所有上传

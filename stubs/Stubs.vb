@@ -14,12 +14,4 @@ Namespace Foxtable
         Public CancelAll As Boolean
     End Class
 
-    Public Class FileInfo
-        Public ReadOnly Length As Long
-
-        Public Sub New(ByVal fileName As String)
-            Length = New System.IO.FileInfo(fileName).Length
-        End Sub
-    End Class
-
 End Namespace
